@@ -1,0 +1,6 @@
+''' <summary>
+''' Every control, including tbMJ, comes from the designer partial class.
+''' </summary>
+Public Class frmUnicodeGaiji
+
+End Class
