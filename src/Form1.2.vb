@@ -349,7 +349,7 @@ Partial Public Class Form1
             ' "F040", as the callers build it. When several rows match, the last one wins. No
             ' match returns "".
             Dim selectData = From sjisGaiji As Shift932Gaiji In arrayShift932Gaiji
-                             Where sjisGaiji.C932Cp = strShiftJIS
+                             Where sjisGaiji.dicS932 = strShiftJIS
                              Select sjisGaiji
             Dim strMJ As String = ""
             For Each sD In selectData
@@ -364,7 +364,7 @@ Partial Public Class Form1
     Private Function ShiftJIS2MJNumberUCS(strShiftJIS As String) As String
         Try
             Dim selectData = From sjisGaiji As Shift932Gaiji In arrayShift932Gaiji
-                             Where sjisGaiji.C932Cp = strShiftJIS
+                             Where sjisGaiji.dicS932 = strShiftJIS
                              Select sjisGaiji
             Dim strMJ As String = ""
             For Each sD In selectData

@@ -499,7 +499,7 @@ Partial Public Class Form1
             Dim sjisCode As String = ""
             Dim charData As String = ""
             Dim byteCharacter() As Byte = New Byte() {}
-            Dim setE As Text.Encoding = Text.Encoding.GetEncoding(932)
+            Dim setE As System.Text.Encoding = System.Text.Encoding.GetEncoding(932)
             sjisCode = tbShiftJISCode.Text
             ' This only checks that the input is hex. A non-hex entry throws, and its message is
             ' shown.

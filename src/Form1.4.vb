@@ -47,7 +47,7 @@ Partial Public Class Form1
       ' When several rows share the same code the loop keeps the last match; no match, or a
       ' dictionary that was never loaded, gives "".
       Dim query = From n In arrayShift932Gaiji
-                  Where strShiftJIS = n.dicShift932
+                  Where strShiftJIS = n.dicS932
                   Select n
       Dim strUCS As String = ""
       For Each r As Shift932Gaiji In query
