@@ -16,6 +16,8 @@ Namespace My
             Me.EnableVisualStyles = True
             Me.SaveMySettingsOnExit = True
             Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+            ' Code page 932 from System.Text.Encoding.CodePages maps F040-F9FC to U+E000-U+E757.
+            Global.System.Text.Encoding.RegisterProvider(Global.System.Text.CodePagesEncodingProvider.Instance)
         End Sub
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
