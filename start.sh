@@ -3,6 +3,6 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 . ./deps.sh
-dotnet build src -c Release -nologo -v q
+dotnet build src -c Release -nologo -v q -clp:ErrorsOnly
 cd src/bin/Release/net48
 MONO_IOMAP=all exec mono UnicodeGaiji2MJCharacter100.exe

@@ -281,12 +281,13 @@ Partial Public Class Form1
                     ' A five-digit code starting 2C, 2D or 2E (U+2C000–U+2EFFF) that is followed
                     ' by a five-digit E01xx selector is joined as "base_selector".
                     If (pos = "2C" Or pos = "2D" Or pos = "2E") And (arrayUcs1(i0).Length = 5) Then
-                        Dim p1 As String = arrayUcs1(i0 + 1).Substring(0, 3)
-                        If p1 = "E01" And arrayUcs1(i0 + 1).Length = 5 Then
+                        If arrayUcs1(i0 + 1) IsNot Nothing AndAlso (arrayUcs1(i0 + 1).Substring(0, 3) = "E01" And arrayUcs1(i0 + 1).Length = 5) Then
                             arrayUcs0(a0) = arrayUcs1(i0) & "_" & arrayUcs1(i0 + 1)
                             ' In VB, changing the For variable here skips the selector just
                             ' consumed.
                             i0 += 1
+                        Else
+                            arrayUcs0(a0) = arrayUcs1(i0)
                         End If
                     Else
                         arrayUcs0(a0) = arrayUcs1(i0)

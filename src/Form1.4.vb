@@ -725,11 +725,13 @@ Partial Public Class Form1
         If array2.Length > 1 Then
           Dim target As String = array2(i).Substring(0, 2)
           If (target = "2C" Or target = "2D" Or target = "2E") And array2(i).Length = 5 Then
-            If array2(i + 1).Substring(0, 3) = "E01" And array2(i + 1).Length = 5 Then
+            If array2(i + 1) IsNot Nothing AndAlso (array2(i + 1).Substring(0, 3) = "E01" And array2(i + 1).Length = 5) Then
               array5(j) = array2(i) & "_" & array2(i + 1)
               ' Moving the For variable on here makes Next skip the selector entry that was just
               ' joined, so it is not emitted a second time.
               i = i + 1
+            Else
+              array5(j) = array2(i)
             End If
           Else
             array5(j) = array2(i)
