@@ -11,6 +11,7 @@ Public Module Ui
     Private uiThread As Thread
     Private mainForm As Form
     Private ReadOnly shown As New List(Of String)
+    Private exitHooked As Boolean
 
     ''' <summary>The messages shown while the program started (Form1_Load).</summary>
     Public StartMessages As List(Of String)
@@ -31,6 +32,8 @@ Public Module Ui
         uiThread.SetApartmentState(ApartmentState.STA)
         uiThread.IsBackground = True
         uiThread.Start()
+        If Not exitHooked Then AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Finish
+        exitHooked = True
         Dim waited As Integer = 0
         While mainForm Is Nothing
             If waited > 60000 Then Throw New TimeoutException("Form1 was not shown")
@@ -55,6 +58,21 @@ Public Module Ui
     Public Function Ended() As Boolean
         Return uiThread.Join(10000)
     End Function
+
+    ''' <summary>
+    ''' Disposes the program's forms on its thread when the test run ends, so that no form is left
+    ''' to Mono's finalizer after its drawing library has shut down.
+    ''' </summary>
+    Private Sub Finish(sender As Object, e As EventArgs)
+        If Not uiThread.IsAlive Then Return
+        mainForm.Invoke(Sub()
+                            My.Forms.frmUnicodeGaiji = Nothing
+                            My.Forms.frmShiftJISGaiji = Nothing
+                            My.Forms.frmVersion = Nothing
+                            My.Forms.Form1 = Nothing
+                        End Sub)
+        Ended()
+    End Sub
 
     Public Function TakeMessages() As List(Of String)
         SyncLock shown
