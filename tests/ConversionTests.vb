@@ -41,4 +41,16 @@ Public Class ConversionTests
             Assert.Equal({"2C0FE_E0100 ", extE & selector, "2C0FE_E0100 ", extE & selector}, Convert(extE & selector, mjGaiji))
         Next
     End Sub
+
+    <Fact>
+    Public Sub SurrogatePairsIvsLineBreaksAndGaijiWithoutRow()
+        Dim yoshi As String = Char.ConvertFromUtf32(&H20BB7)
+        Dim kuzu As String = "葛" & Char.ConvertFromUtf32(&HE0102)
+        ' U+20B9F is not in the table; U+E010 has no row in the gaiji table and adds nothing.
+        Dim text As String = yoshi & kuzu & vbCrLf & Char.ConvertFromUtf32(&H20B9F) & ChrW(&HE010)
+        For Each mjGaiji As Boolean In {False, True}
+            Assert.Equal({"20BB7 845B_E0102 000D 000A 20B9F E010 ", yoshi & kuzu & vbCrLf & "❌", "20BB7 845B_E0102 000D 000A 274C ", yoshi & kuzu & vbCrLf & "❌"},
+                         Convert(text, mjGaiji))
+        Next
+    End Sub
 End Class
