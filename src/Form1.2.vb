@@ -134,16 +134,16 @@ Partial Public Class Form1
         Try
             Dim pathCSV As String = ".\data\ShiftJISGaiji2MJCharacter.csv"
             ' This file is read with code page 932, unlike the UTF-8 table at load. The parsed
-            ' rows stay in arrayCSV, and arrayShift932Gaiji is not changed.
+            ' rows replace arrayShift932Gaiji.
             Dim sjisEnc As Encoding = Encoding.GetEncoding(932) 'CodePage932_Shift_JIS
             Dim strData As String = File.ReadAllText(pathCSV, sjisEnc)
             strData = strData.Replace(vbCr, "")
             Dim arrayData() As String = strData.Split(ControlChars.Lf)
 
-            Dim arrayCSV(arrayData.Length - 1 - 1) As Shift932Gaiji
+            ReDim arrayShift932Gaiji(arrayData.Length - 1 - 1)
             For i As Integer = 0 To arrayData.Length - 1 - 1
                 Dim arrayDataAll() As String = arrayData(i).Split(","c) '列数
-                arrayCSV(i) = New Shift932Gaiji(arrayDataAll(0), arrayDataAll(1), arrayDataAll(2), arrayDataAll(3))
+                arrayShift932Gaiji(i) = New Shift932Gaiji(arrayDataAll(0), arrayDataAll(1), arrayDataAll(2), arrayDataAll(3))
             Next
             MessageBox.Show("Shift_JIS外字領域のデータを読み込みました。", "Shift_JIS外字 to MJ文字情報基盤")
         Catch ex As Exception
@@ -160,9 +160,10 @@ Partial Public Class Form1
             Dim g As Integer = 0
             Dim bln As Boolean = False
 
-            For i As Integer = 0 To bs.Length - 1 - 1 Step 2
+            ' An odd last byte is read as both c1 and c2 of its pass, so it is checked too.
+            For i As Integer = 0 To bs.Length - 1 Step 2
                 Dim b1 As String = "00" & Convert.ToString(bs(i), 16).ToUpper()
-                c2 = "00" & Convert.ToString(bs(i + 1), 16).ToUpper()
+                c2 = "00" & Convert.ToString(bs(Math.Min(i + 1, bs.Length - 1)), 16).ToUpper()
                 c1 = b1.Substring(b1.Length - 2, 2)
                 c2 = c2.Substring(c2.Length - 2, 2)
                 ' Characters that code page 932 cannot encode come out as "?" (3F), so True means
@@ -181,7 +182,7 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Splits tb1 into two-byte code page 932 codes. tb2 shows them in hex separated by spaces, and
+    ''' Splits tb1 into one- or two-byte code page 932 codes. tb2 shows them in hex separated by spaces, and
     ''' tb3 shows the text with user-defined codes replaced by MJ values.
     ''' </summary>
     Private Sub btShiftJISCode4_Click(sender As Object, e As EventArgs) Handles btShiftJISCode4.Click
@@ -191,10 +192,9 @@ Partial Public Class Form1
             Dim bs As Byte() = Encoding.GetEncoding(932).GetBytes(strShiftJIS)
             Dim c1 As String = ""
             Dim c2 As String = ""
-            ' VB "/" gives a Double that is rounded to even when stored as Integer, so 5 bytes
-            ' give 2 and 7 bytes give 4. ReDim then makes cCount + 1 slots, which is always more
-            ' than the byte pairs, and the unused slots stay Nothing.
-            Dim cCount As Integer = bs.Length / 2
+            ' Each character takes one or two bytes, so bs.Length + 1 slots always hold every code;
+            ' arrayA is cut to the codes read, plus one slot that stays Nothing.
+            Dim cCount As Integer = bs.Length
             Dim arrayA(-1) As String
             ReDim arrayA(cCount)
 
@@ -205,18 +205,23 @@ Partial Public Class Form1
             ReDim arrayCM(cCount)
 
             Dim ca As Integer = 0
-            ' Bytes are read strictly in pairs, so a one-byte character such as ASCII or
-            ' half-width kana shifts every later pair. An odd final byte is ignored.
-            For i As Integer = 0 To bs.Length - 1 - 1 Step 2
+            ' A lead byte (81-9F, E0-FC) and the byte after it make one code; any other byte, such
+            ' as ASCII or half-width kana, is a one-byte code of its own.
+            For i As Integer = 0 To bs.Length - 1
                 c1 = "00" & Convert.ToString(bs(i), 16).ToUpper()
-                c2 = "00" & Convert.ToString(bs(i + 1), 16).ToUpper()
+                c2 = ""
+                If ((bs(i) >= &H81 And bs(i) <= &H9F) Or (bs(i) >= &HE0 And bs(i) <= &HFC)) And i < bs.Length - 1 Then
+                    c2 = "00" & Convert.ToString(bs(i + 1), 16).ToUpper()
+                    c2 = c2.Substring(c2.Length - 2, 2)
+                    i = i + 1
+                End If
                 c1 = c1.Substring(c1.Length - 2, 2)
-                c2 = c2.Substring(c2.Length - 2, 2)
                 arrayA(ca) = (c1 & c2)
                 arrayC(ca) = ShiftJISCode2Char(c1 & c2)
                 arrayCM(ca) = ShiftJIS2MJNumber(c1 & c2)
                 ca = ca + 1
             Next
+            ReDim Preserve arrayA(ca)
             Dim strA As String = ""
             For i As Integer = 0 To arrayA.Length - 1
                 strA = strA & arrayA(i) & " "
@@ -242,7 +247,7 @@ Partial Public Class Form1
             For i As Integer = 0 To arrayA.Length - 1
                 Dim sjisValu As Integer = Convert.ToInt32(arrayA(i), 16)
                 ' Only codes F040 through F9FC, the code page 932 user-defined area, take the MJ
-                ' value from the CSV table. Every other pair shows its decoded character. A
+                ' value from the CSV table. Every other code shows its decoded character. A
                 ' user-defined code with no CSV row adds nothing to the text.
                 If sjisValu > &HF03F And sjisValu < &HF9FD Then
                     arrayCombineM(i) = arrayCM(i)
@@ -269,7 +274,7 @@ Partial Public Class Form1
             Dim bs As Byte() = Encoding.GetEncoding(932).GetBytes(strShiftJIS)
             Dim c1 As String = ""
             Dim c2 As String = ""
-            Dim cCount As Integer = bs.Length / 2
+            Dim cCount As Integer = bs.Length
             Dim arrayA(-1) As String
             ReDim arrayA(cCount)
 
@@ -280,16 +285,21 @@ Partial Public Class Form1
             ReDim arrayCM(cCount)
 
             Dim ca As Integer = 0
-            For i As Integer = 0 To bs.Length - 1 - 1 Step 2
+            For i As Integer = 0 To bs.Length - 1
                 c1 = "00" & Convert.ToString(bs(i), 16).ToUpper()
-                c2 = "00" & Convert.ToString(bs(i + 1), 16).ToUpper()
+                c2 = ""
+                If ((bs(i) >= &H81 And bs(i) <= &H9F) Or (bs(i) >= &HE0 And bs(i) <= &HFC)) And i < bs.Length - 1 Then
+                    c2 = "00" & Convert.ToString(bs(i + 1), 16).ToUpper()
+                    c2 = c2.Substring(c2.Length - 2, 2)
+                    i = i + 1
+                End If
                 c1 = c1.Substring(c1.Length - 2, 2)
-                c2 = c2.Substring(c2.Length - 2, 2)
                 arrayA(ca) = (c1 & c2)
                 arrayC(ca) = ShiftJISCode2Char(c1 & c2)
                 arrayCM(ca) = ShiftJIS2MJNumber(c1 & c2)
                 ca = ca + 1
             Next
+            ReDim Preserve arrayA(ca)
             Dim strA As String = ""
             For i As Integer = 0 To arrayA.Length - 1
                 strA = strA & arrayA(i) & " "
@@ -333,7 +343,9 @@ Partial Public Class Form1
             Dim bytes() As Byte
             ReDim bytes(-1)
             Dim i As Integer = Convert.ToInt32(strCode, 16)
-            ' Uses the first four hex digits. A shorter or non-hex string returns "".
+            ' Two hex digits are a one-byte character; otherwise the first four hex digits are
+            ' used. Any other short or non-hex string returns "".
+            If strCode.Length = 2 Then Return SJIS.GetString({Convert.ToByte(i)})
             Dim cAb1 As Integer = Convert.ToInt32(strCode.Substring(0, 2), 16)
             Dim cAb2 As Integer = Convert.ToInt32(strCode.Substring(2, 2), 16)
             bytes = {Convert.ToByte(cAb1), Convert.ToByte(cAb2)}

@@ -320,7 +320,7 @@ Partial Public Class Form1
             End While
             '上段テキストボックスに送る
             frmShiftJISGaiji.tb6.Text = strUnicodeText
-            frmShiftJISGaiji.tb6.Select(tb6.Text.Length, 0)
+            frmShiftJISGaiji.tb6.Select(frmShiftJISGaiji.tb6.Text.Length, 0)
             tb1.Select()
 
         Catch ex As Exception
@@ -727,8 +727,6 @@ Partial Public Class Form1
             Else
                 strReturnMJUCS = "■"
             End If
-            ' Side effect: every call writes into tb1 at the caret.
-            tb1.SelectedText = strReturnMJUCS
 
             Return i
         Catch ex As Exception

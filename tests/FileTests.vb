@@ -27,6 +27,9 @@ Public Class FileTests
         ' A character outside Shift_JIS that became "?" when the text was saved as Shift_JIS.
         Assert.Equal("A?", OpenShiftJIS({&H41, &H3F}, messages))
         Assert.Equal({"ファイルの文字コードが、Shift_JIS(ANSI)で保存されているか、" & vbCrLf & "確認してください。"}, messages)
+        ' Also as the last byte of an odd byte count.
+        Assert.Equal("あ?", OpenShiftJIS({&H82, &HA0, &H3F}, messages))
+        Assert.Equal({"ファイルの文字コードが、Shift_JIS(ANSI)で保存されているか、" & vbCrLf & "確認してください。"}, messages)
     End Sub
 
     <Fact>

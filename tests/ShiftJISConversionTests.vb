@@ -42,6 +42,11 @@ Public Class ShiftJISConversionTests
         Dim expected As String() = {"8A8B F040 F044  ", "葛MJ026190MJ999999", "葛U+9089U+3013", "", "葛邉〓"}
         Assert.Equal(expected, Press(gaiji, False, "btShiftJISCode4", "btMatch"))
         Assert.Equal(expected, Press(gaiji, False, "btShiftJISGaiji2MJUCSChar"))
+        ' A one-byte character (ASCII, half-width kana) is a code of its own, so the pairs after it
+        ' stay aligned and a last odd byte is kept.
+        Dim mixed As String = "A葛" & ChrW(&HE000) & "ｱB"
+        Assert.Equal({"41 8A8B F040 B1 42  ", "A葛MJ026190ｱB", "A葛U+9089ｱB", "", "A葛邉ｱB"}, Press(mixed, False, "btShiftJISGaiji2MJUCSChar"))
+        Assert.Equal("A葛MJ026190ｱB", Press(mixed, False, "btShiftJISCode4")(1))
         ' Only F040-F9FC take the table's MJ number; a code with no row adds nothing.
         Assert.Equal("葛", Press("葛" & ChrW(&HE010), False, "btShiftJISCode4")(1))
     End Sub
