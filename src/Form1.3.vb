@@ -721,12 +721,6 @@ Partial Public Class Form1
                 mHit = mHit.NextMatch()
                 i += 1
             End While
-            Dim strReturnMJUCS As String = ""
-            If i > 0 Then
-                strReturnMJUCS = strGetMJNumber(0)
-            Else
-                strReturnMJUCS = "■"
-            End If
 
             Return i
         Catch ex As Exception
