@@ -85,7 +85,7 @@ Partial Public Class Form1
 
     Private Function HentaiganaMJToUnicodeSearch(ByVal strMJ As String) As String
         Try
-            Dim qMJ = From mjMap In arrayHentagana _
+            Dim qMJ = From mjMap In arrayHentaigana _
                 Where mjMap.dicMJ = strMJ _
                 Select mjMap
 
@@ -220,13 +220,13 @@ Partial Public Class Form1
         Try
             Dim strCharacter As String = tb5.Text
             Dim u16 As System.Text.Encoding = System.Text.Encoding.Unicode
-            Dim teEnumrator As System.Globalization.TextElementEnumerator =
+            Dim teEnumerator As System.Globalization.TextElementEnumerator =
                 Globalization.StringInfo.GetTextElementEnumerator(strCharacter)
-            teEnumrator.Reset()
+            teEnumerator.Reset()
             Dim strUcs As String = ""
             Dim strUnicodeText As String = ""
-            While teEnumrator.MoveNext()
-                Dim te As String = teEnumrator.GetTextElement()
+            While teEnumerator.MoveNext()
+                Dim te As String = teEnumerator.GetTextElement()
                 strUcs = TextElementToUCS(te)
                 strUnicodeText &= strUcs & " "
             End While
@@ -242,12 +242,12 @@ Partial Public Class Form1
     Private Function Character2UCS(ByVal strS As String) As String
         Try
             Dim u16 As System.Text.Encoding = System.Text.Encoding.Unicode
-            Dim teEnumrator As System.Globalization.TextElementEnumerator =
+            Dim teEnumerator As System.Globalization.TextElementEnumerator =
                 Globalization.StringInfo.GetTextElementEnumerator(strS)
-            teEnumrator.Reset()
+            teEnumerator.Reset()
             Dim strUcs As String
             Dim countUcs As Integer = 0
-            While teEnumrator.MoveNext()
+            While teEnumerator.MoveNext()
                 countUcs += 1
             End While
 
@@ -265,9 +265,9 @@ Partial Public Class Form1
             Dim strUnicodeText As String = ""
             Dim i As Integer = 0
 
-            teEnumrator.Reset()
-            While teEnumrator.MoveNext()
-                Dim te As String = teEnumrator.GetTextElement()
+            teEnumerator.Reset()
+            While teEnumerator.MoveNext()
+                Dim te As String = teEnumerator.GetTextElement()
                 arrayUcs1(i) = TextElementToUCS(te)
                 i += 1
             End While
@@ -309,12 +309,12 @@ Partial Public Class Form1
         Try
             Dim strCharacter As String = tb5.Text
             Dim u16 As System.Text.Encoding = System.Text.Encoding.Unicode
-            Dim teEnumrator As System.Globalization.TextElementEnumerator = Globalization.StringInfo.GetTextElementEnumerator(strCharacter)
-            teEnumrator.Reset()
+            Dim teEnumerator As System.Globalization.TextElementEnumerator = Globalization.StringInfo.GetTextElementEnumerator(strCharacter)
+            teEnumerator.Reset()
             Dim strUcs As String = ""
             Dim strUnicodeText As String = ""
-            While teEnumrator.MoveNext()
-                Dim te As String = teEnumrator.GetTextElement()
+            While teEnumerator.MoveNext()
+                Dim te As String = teEnumerator.GetTextElement()
                 strUcs = TextElementToUCS(te)
                 strUnicodeText &= strUcs & " "
             End While

@@ -106,12 +106,12 @@ Partial Public Class Form1
       '
       ' Unicode文字図形用領域外の文字は、Unicode外字に変換する。
       '
-      Dim unicodeStart As Integer = Convert.ToInt32("F040", 16)
-      Dim unicodeEND As Integer = Convert.ToInt32("F9FC", 16)
+      Dim sjisGaijiStart As Integer = Convert.ToInt32("F040", 16)
+      Dim sjisGaijiEnd As Integer = Convert.ToInt32("F9FC", 16)
       Dim sjisMJHEXStr As String = ""                 'sjisRenewMJHEXに使う16進数の文字列
       For i As Integer = 0 To maxLen - 1
         Dim tgt As Integer = Convert.ToInt32(sjisHEXs(i), 16)
-        If tgt >= unicodeStart And tgt <= unicodeEND Then
+        If tgt >= sjisGaijiStart And tgt <= sjisGaijiEnd Then
           '
           ' Unicode外字1文字を、Unicode外字（グリフ）に変換する。
           '
@@ -204,12 +204,12 @@ Partial Public Class Form1
       '
       ' Unicode外字領域外の文字は、Unicode外字に変換する。
       '
-      Dim unicodeStart As Integer = Convert.ToInt32("F040", 16)
-      Dim unicodeEND As Integer = Convert.ToInt32("F9FC", 16)
+      Dim sjisGaijiStart As Integer = Convert.ToInt32("F040", 16)
+      Dim sjisGaijiEnd As Integer = Convert.ToInt32("F9FC", 16)
       Dim sjisMJHEXStr As String = ""                 'sjisRenewMJHEXに使う16進数の文字列
       For i As Integer = 0 To maxLen - 1
         Dim tgt As Integer = Convert.ToInt32(sjisHEXs(i), 16)
-        If tgt >= unicodeStart And tgt <= unicodeEND Then
+        If tgt >= sjisGaijiStart And tgt <= sjisGaijiEnd Then
           ' The result is split on "$"; when the first field is MJ999999 the second field is
           ' turned into a glyph name instead, so that case needs at least two fields.
           Dim strArray() As String = ShiftJIS2MJNumberUCS(sjisHEXs(i)).Split("$")
@@ -368,7 +368,7 @@ Partial Public Class Form1
     '
     Dim filename As String = String.Empty
     ' The text is captured before the dialog, so edits made while it is open are not saved.
-    Dim me1 As String = tb1.Text           '結果のテキスト
+    Dim strText As String = tb1.Text       '結果のテキスト
     Try
       Using SaveFileDialog1 As New SaveFileDialog()
         'ダイアログボックスのタイトルを設定します。
@@ -389,7 +389,7 @@ Partial Public Class Form1
           Using sw As New System.IO.StreamWriter(filename, False, enc)
             ' WriteLine adds a line break after the text, and this encoding writes no byte order
             ' mark.
-            sw.WriteLine(me1)
+            sw.WriteLine(strText)
           End Using
           '
           ' ファイル名をラベルに表示
@@ -408,7 +408,7 @@ Partial Public Class Form1
     ' Unicodeでテキストファイルを保存する。
     '
     Dim filename As String = String.Empty
-    Dim me1 As String = tb1.Text           '結果のテキスト
+    Dim strText As String = tb1.Text       '結果のテキスト
     Try
       Using SaveFileDialog1 As New SaveFileDialog()
         'ダイアログボックスのタイトルを設定します。
@@ -427,7 +427,7 @@ Partial Public Class Form1
           ' Encoding.Unicode is UTF-16 LE, and StreamWriter writes its FF FE byte order mark at
           ' the start of the new file.
           Using sw As New System.IO.StreamWriter(filename, False, enc)
-            sw.WriteLine(me1)
+            sw.WriteLine(strText)
           End Using
           '
           ' ファイル名をラベルに表示
@@ -446,7 +446,7 @@ Partial Public Class Form1
     ' Unicodeでテキストファイルを保存する。(結果テキスト用)
     '
     Dim filename As String = String.Empty
-    Dim me1 As String = tb5.Text           '最後段結果のテキスト
+    Dim strText As String = tb5.Text       '最後段結果のテキスト
     Try
       Using SaveFileDialog1 As New SaveFileDialog()
         'ダイアログボックスのタイトルを設定します。
@@ -463,7 +463,7 @@ Partial Public Class Form1
           filename = SaveFileDialog1.FileName
           Dim enc As Encoding = Encoding.Unicode
           Using sw As New System.IO.StreamWriter(filename, False, enc)
-            sw.WriteLine(me1)
+            sw.WriteLine(strText)
           End Using
           '
           ' ファイル名をラベルに表示
@@ -555,7 +555,7 @@ Partial Public Class Form1
     Dim filename As String = String.Empty
     ' This saves the Shift_JIS window's tb3 only; the Unicode path writes frmUnicodeGaiji.tb3,
     ' which is not saved here.
-    Dim me1 As String = frmShiftJISGaiji.tb3.Text   '文字 + MJ文字図形名の文字列	  'frmShiftJISGaijiのtb3を指す
+    Dim strText As String = frmShiftJISGaiji.tb3.Text   '文字 + MJ文字図形名の文字列	  'frmShiftJISGaijiのtb3を指す
     Try
       Using SaveFileDialog1 As New SaveFileDialog()
         'ダイアログボックスのタイトルを設定します。
@@ -572,7 +572,7 @@ Partial Public Class Form1
           filename = SaveFileDialog1.FileName
           Dim enc As Encoding = Encoding.Unicode
           Using sw As New System.IO.StreamWriter(filename, False, enc)
-            sw.WriteLine(me1)
+            sw.WriteLine(strText)
           End Using
           '
           ' ファイル名をラベルに表示
@@ -592,7 +592,7 @@ Partial Public Class Form1
     ' 文字 + MJ文字図形番号をUTF-16 LEで保存する。
     '
     Dim filename As String = String.Empty
-    Dim me1 As String = frmShiftJISGaiji.tb3.Text   '文字 + MJ文字図形名の文字列
+    Dim strText As String = frmShiftJISGaiji.tb3.Text   '文字 + MJ文字図形名の文字列
     Try
       Using SaveFileDialog1 As New SaveFileDialog()
         'ダイアログボックスのタイトルを設定します。
@@ -609,7 +609,7 @@ Partial Public Class Form1
           filename = SaveFileDialog1.FileName
           Dim enc As Encoding = Encoding.Unicode
           Using sw As New System.IO.StreamWriter(filename, False, enc)
-            sw.WriteLine(me1)
+            sw.WriteLine(strText)
           End Using
           '
           ' ファイル名をラベルに表示
@@ -630,12 +630,12 @@ Partial Public Class Form1
     Try
       ' These are the decimal forms of the bounds F040 and F9FC used above, so the message shows
       ' "F040 : F9FC".
-      Dim A As Integer = 61504        '10進数
-      Dim B As Integer = 63996        '10進数
+      Dim gaijiStart As Integer = 61504        '10進数
+      Dim gaijiEnd As Integer = 63996          '10進数
 
-      Dim st As String = Convert.ToString(A, 16).ToUpper                    ' 2，10=>16進数，大文字に変換
-      Dim ss As String = Convert.ToString(B, 16).ToUpper                    ' 2，10=>16進数，大文字に変換
-      MessageBox.Show(st & " : " & ss)
+      Dim hexStart As String = Convert.ToString(gaijiStart, 16).ToUpper     ' 2，10=>16進数，大文字に変換
+      Dim hexEnd As String = Convert.ToString(gaijiEnd, 16).ToUpper         ' 2，10=>16進数，大文字に変換
+      MessageBox.Show(hexStart & " : " & hexEnd)
     Catch
       MessageBox.Show(Err.Description)
     End Try
@@ -691,17 +691,17 @@ Partial Public Class Form1
       '
       ' 一文字ずつのUnicodeを配列に入れる。
       '
-      Dim array2() As String = {}                                       'Unicode (TextElementToUCS)
+      Dim arrayUCS() As String = {}                                     'Unicode (TextElementToUCS)
       ' The upper bound arrayLen leaves one spare slot beyond the counted elements.
-      ReDim array2(arrayLen)
-      Dim array5() As String = {}                                       '組み合わせ文字をまとめたUnicode
-      ReDim array5(arrayLen)
-      Dim array6() As String = {}                                       'MJNumber           (MJNumberCheck)
-      ReDim array6(arrayLen)
-      Dim array3() As String = {}                                       'MJ文字図形名       (UCSToString6)
-      ReDim array3(arrayLen)
-      Dim array7() As String = {}                                       'Unicode -> MJ文字図形名（ UnicodeGaiji -> MJnumber）
-      ReDim array7(arrayLen)
+      ReDim arrayUCS(arrayLen)
+      Dim arrayUnicode() As String = {}                                 '組み合わせ文字をまとめたUnicode
+      ReDim arrayUnicode(arrayLen)
+      Dim arrayMJ() As String = {}                                      'MJNumber           (MJNumberCheck)
+      ReDim arrayMJ(arrayLen)
+      Dim arrayUCS6() As String = {}                                    'MJ文字図形名       (UCSToString6)
+      ReDim arrayUCS6(arrayLen)
+      Dim arrayMoji() As String = {}                                    'Unicode -> MJ文字図形名（ UnicodeGaiji -> MJnumber）
+      ReDim arrayMoji(arrayLen)
 
       Dim UnicodeAndMJ As String = ""                                    'Unicode文字列　（確認用）
       Dim UnicodeAndMJFonts As String = ""                               'Fontに表示のためのフォント名　(確認用)
@@ -710,7 +710,7 @@ Partial Public Class Form1
       Dim i As Integer = 0
       Do While (myEnumerator2.MoveNext())
         Dim onestr As String = myEnumerator2.GetTextElement()
-        array2(i) = TextElementToUCS(onestr)                            ' 1文字を、N文字の'16進数(uPppppppp)文字列にする。  
+        arrayUCS(i) = TextElementToUCS(onestr)                          ' 1文字を、N文字の'16進数(uPppppppp)文字列にする。  
         i = i + 1
       Loop
       '
@@ -721,23 +721,23 @@ Partial Public Class Form1
       ' or 2E followed by a five-digit code starting E01 becomes one joined entry, e.g. "2CE93"
       ' and "E0100" give "2CE93_E0100". j counts the entries actually written, so later loops must
       ' stop at j - 1, not at arrayLen.
-      For i = 0 To array2.Length - 2
-        If array2.Length > 1 Then
-          Dim target As String = array2(i).Substring(0, 2)
-          If (target = "2C" Or target = "2D" Or target = "2E") And array2(i).Length = 5 Then
-            If array2(i + 1) IsNot Nothing AndAlso (array2(i + 1).Substring(0, 3) = "E01" And array2(i + 1).Length = 5) Then
-              array5(j) = array2(i) & "_" & array2(i + 1)
+      For i = 0 To arrayUCS.Length - 2
+        If arrayUCS.Length > 1 Then
+          Dim target As String = arrayUCS(i).Substring(0, 2)
+          If (target = "2C" Or target = "2D" Or target = "2E") And arrayUCS(i).Length = 5 Then
+            If arrayUCS(i + 1) IsNot Nothing AndAlso (arrayUCS(i + 1).Substring(0, 3) = "E01" And arrayUCS(i + 1).Length = 5) Then
+              arrayUnicode(j) = arrayUCS(i) & "_" & arrayUCS(i + 1)
               ' Moving the For variable on here makes Next skip the selector entry that was just
               ' joined, so it is not emitted a second time.
               i = i + 1
             Else
-              array5(j) = array2(i)
+              arrayUnicode(j) = arrayUCS(i)
             End If
           Else
-            array5(j) = array2(i)
+            arrayUnicode(j) = arrayUCS(i)
           End If
         Else
-          array5(j) = array2(i)
+          arrayUnicode(j) = arrayUCS(i)
         End If
         j = j + 1
       Next
@@ -746,47 +746,47 @@ Partial Public Class Form1
       '
       Dim UCSToString6Result As String = ""
       For i = 0 To j - 1
-        UnicodeAndMJ = UnicodeAndMJ & array5(i) & " "
-        array6(i) = MJNumberCheck(array5(i))                            'dicUCSの置き換えチェック -> (getUCS2MJNumber)
-        UnicodeAndMJFonts = UnicodeAndMJFonts & array6(i) & " "
-        array3(i) = UCSToString6(array5(i))                             'dicUCSだけチェック(続けてgetUCS文字に変更，16進数の文字列にも対応 )
-        UCSToString6Result = UCSToString6Result & array3(i)
+        UnicodeAndMJ = UnicodeAndMJ & arrayUnicode(i) & " "
+        arrayMJ(i) = MJNumberCheck(arrayUnicode(i))                     'dicUCSの置き換えチェック -> (getUCS2MJNumber)
+        UnicodeAndMJFonts = UnicodeAndMJFonts & arrayMJ(i) & " "
+        arrayUCS6(i) = UCSToString6(arrayUnicode(i))                    'dicUCSだけチェック(続けてgetUCS文字に変更，16進数の文字列にも対応 )
+        UCSToString6Result = UCSToString6Result & arrayUCS6(i)
       Next
       frmUnicodeGaiji.tb2.Text = UnicodeAndMJ                           'Unicode文字列　（確認用）
       ' E000..F8FF is the BMP Private Use Area; only single four-digit entries inside it are
       ' looked up through UCS2MJNumber.
       Dim unicodeStart As Integer = Convert.ToInt32("E000", 16)
       Dim unicodeEND As Integer = Convert.ToInt32("F8FF", 16)
-      Dim array1 As String = ""                                         'frmUnicodeGaijiのtb3を指す
+      Dim strMoji As String = ""                                        'frmUnicodeGaijiのtb3を指す
       '
       ' もし、Unicode外字ならば、MJ番号に変更する。
       '
       For i = 0 To j - 1
         ' Range checks work only on four-digit BMP codes; joined entries and supplementary codes
         ' skip the Private Use test and go straight to the MJ999999 check.
-        If array5(i).Length > 4 Then
-          If array6(i) = "MJ999999" Then          'システムに無い文字の場合は❌マークを表示
-            array7(i) = "❌"
+        If arrayUnicode(i).Length > 4 Then
+          If arrayMJ(i) = "MJ999999" Then         'システムに無い文字の場合は❌マークを表示
+            arrayMoji(i) = "❌"
           Else
-            array7(i) = array3(i)
+            arrayMoji(i) = arrayUCS6(i)
           End If
         Else
           ' Entries of four digits or fewer parse as a single hex number here.
-          Dim tgt As Integer = Convert.ToInt32(array5(i), 16)
+          Dim tgt As Integer = Convert.ToInt32(arrayUnicode(i), 16)
           If tgt >= unicodeStart And tgt <= unicodeEND Then
-            array7(i) = UCS2MJNumber(array5(i))
-          ElseIf array6(i) = "MJ999999" Then      'システムに無い文字の場合は❌マークを表示
-            array7(i) = "❌"
+            arrayMoji(i) = UCS2MJNumber(arrayUnicode(i))
+          ElseIf arrayMJ(i) = "MJ999999" Then     'システムに無い文字の場合は❌マークを表示
+            arrayMoji(i) = "❌"
           Else
-            array7(i) = array3(i)
+            arrayMoji(i) = arrayUCS6(i)
           End If
         End If
-        array1 = array1 & array7(i)
+        strMoji = strMoji & arrayMoji(i)
       Next
 
-      frmUnicodeGaiji.tb3.Text = array1                                 'MJ番号設定番号をMJ文字図形名に変換
+      frmUnicodeGaiji.tb3.Text = strMoji                                'MJ番号設定番号をMJ文字図形名に変換
       ' tb6 is computed from tb5, so this assignment has to come first.
-      tb5.Text = MJMatchToUCSCharacter(array1)                          ' Unicode外字図形名,合成文字図形名に変換した文字列　を、IPAmj明朝フォントの文字列（UCS表現）に変換
+      tb5.Text = MJMatchToUCSCharacter(strMoji)                         ' Unicode外字図形名,合成文字図形名に変換した文字列　を、IPAmj明朝フォントの文字列（UCS表現）に変換
       frmUnicodeGaiji.tb6.Text = Character2UCS(tb5.Text)                'キャラクター用表示変換 
     Catch
       MessageBox.Show(Err.Description)

@@ -88,17 +88,17 @@ Partial Public Class Form1
 
     Private Sub HentaiganaSplit()
         Try
-            Dim mjCV02 As New MJIH00201
-            Dim strData As String = mjCV02.TextData
+            Dim mjIH As New MJIH00201
+            Dim strData As String = mjIH.TextData
             strData = strData.Replace(vbCr, "")
             Dim arrayData() As String = strData.Split("/"c)
 
-            ReDim arrayHentagana(arrayData.Length - 1)
+            ReDim arrayHentaigana(arrayData.Length - 1)
 
             For i As Integer = 0 To arrayData.Length - 1
                 Dim arrayDataAll() As String = arrayData(i).Split(","c)
 
-                arrayHentagana(i) = New Hentaigana(arrayDataAll(0), arrayDataAll(1), arrayDataAll(2), arrayDataAll(3), arrayDataAll(4), arrayDataAll(5), arrayDataAll(6), arrayDataAll(7), arrayDataAll(8))
+                arrayHentaigana(i) = New Hentaigana(arrayDataAll(0), arrayDataAll(1), arrayDataAll(2), arrayDataAll(3), arrayDataAll(4), arrayDataAll(5), arrayDataAll(6), arrayDataAll(7), arrayDataAll(8))
 
             Next
 
@@ -193,16 +193,16 @@ Partial Public Class Form1
             Dim c1 As String = ""
             Dim c2 As String = ""
             ' Each character takes one or two bytes, so bs.Length + 1 slots always hold every code;
-            ' arrayA is cut to the codes read, plus one slot that stays Nothing.
+            ' arrayCode is cut to the codes read, plus one slot that stays Nothing.
             Dim cCount As Integer = bs.Length
-            Dim arrayA(-1) As String
-            ReDim arrayA(cCount)
+            Dim arrayCode(-1) As String
+            ReDim arrayCode(cCount)
 
-            Dim arrayC(-1) As String
-            ReDim arrayC(cCount)
+            Dim arrayChar(-1) As String
+            ReDim arrayChar(cCount)
 
-            Dim arrayCM(-1) As String
-            ReDim arrayCM(cCount)
+            Dim arrayMJ(-1) As String
+            ReDim arrayMJ(cCount)
 
             Dim ca As Integer = 0
             ' A lead byte (81-9F, E0-FC) and the byte after it make one code; any other byte, such
@@ -216,26 +216,26 @@ Partial Public Class Form1
                     i = i + 1
                 End If
                 c1 = c1.Substring(c1.Length - 2, 2)
-                arrayA(ca) = (c1 & c2)
-                arrayC(ca) = ShiftJISCode2Char(c1 & c2)
-                arrayCM(ca) = ShiftJIS2MJNumber(c1 & c2)
+                arrayCode(ca) = (c1 & c2)
+                arrayChar(ca) = ShiftJISCode2Char(c1 & c2)
+                arrayMJ(ca) = ShiftJIS2MJNumber(c1 & c2)
                 ca = ca + 1
             Next
-            ReDim Preserve arrayA(ca)
-            Dim strA As String = ""
-            For i As Integer = 0 To arrayA.Length - 1
-                strA = strA & arrayA(i) & " "
+            ReDim Preserve arrayCode(ca)
+            Dim strCode As String = ""
+            For i As Integer = 0 To arrayCode.Length - 1
+                strCode = strCode & arrayCode(i) & " "
             Next
-            frmShiftJISGaiji.tb2.Text = strA
+            frmShiftJISGaiji.tb2.Text = strCode
 
             Dim strC As String = ""
-            For i As Integer = 0 To arrayA.Length - 1
-                strC = strC & arrayC(i)
+            For i As Integer = 0 To arrayCode.Length - 1
+                strC = strC & arrayChar(i)
             Next
 
             Dim strCM As String = ""
-            For i As Integer = 0 To arrayA.Length - 1
-                strCM = strCM & arrayCM(i)
+            For i As Integer = 0 To arrayCode.Length - 1
+                strCM = strCM & arrayMJ(i)
             Next
 
             Dim arrayCombineM(-1) As String
@@ -243,16 +243,16 @@ Partial Public Class Form1
 
             Dim strCombineM As String = ""
             ' A Nothing slot converts to 0 and takes the else branch, adding nothing to the text.
-            ' In strA it still adds a trailing space.
-            For i As Integer = 0 To arrayA.Length - 1
-                Dim sjisValu As Integer = Convert.ToInt32(arrayA(i), 16)
+            ' In strCode it still adds a trailing space.
+            For i As Integer = 0 To arrayCode.Length - 1
+                Dim sjisValue As Integer = Convert.ToInt32(arrayCode(i), 16)
                 ' Only codes F040 through F9FC, the code page 932 user-defined area, take the MJ
                 ' value from the CSV table. Every other code shows its decoded character. A
                 ' user-defined code with no CSV row adds nothing to the text.
-                If sjisValu > &HF03F And sjisValu < &HF9FD Then
-                    arrayCombineM(i) = arrayCM(i)
+                If sjisValue > &HF03F And sjisValue < &HF9FD Then
+                    arrayCombineM(i) = arrayMJ(i)
                 Else
-                    arrayCombineM(i) = arrayC(i)
+                    arrayCombineM(i) = arrayChar(i)
                 End If
                 strCombineM = strCombineM & arrayCombineM(i)
             Next
@@ -275,14 +275,14 @@ Partial Public Class Form1
             Dim c1 As String = ""
             Dim c2 As String = ""
             Dim cCount As Integer = bs.Length
-            Dim arrayA(-1) As String
-            ReDim arrayA(cCount)
+            Dim arrayCode(-1) As String
+            ReDim arrayCode(cCount)
 
-            Dim arrayC(-1) As String
-            ReDim arrayC(cCount)
+            Dim arrayChar(-1) As String
+            ReDim arrayChar(cCount)
 
-            Dim arrayCM(-1) As String
-            ReDim arrayCM(cCount)
+            Dim arrayMJ(-1) As String
+            ReDim arrayMJ(cCount)
 
             Dim ca As Integer = 0
             For i As Integer = 0 To bs.Length - 1
@@ -294,38 +294,38 @@ Partial Public Class Form1
                     i = i + 1
                 End If
                 c1 = c1.Substring(c1.Length - 2, 2)
-                arrayA(ca) = (c1 & c2)
-                arrayC(ca) = ShiftJISCode2Char(c1 & c2)
-                arrayCM(ca) = ShiftJIS2MJNumber(c1 & c2)
+                arrayCode(ca) = (c1 & c2)
+                arrayChar(ca) = ShiftJISCode2Char(c1 & c2)
+                arrayMJ(ca) = ShiftJIS2MJNumber(c1 & c2)
                 ca = ca + 1
             Next
-            ReDim Preserve arrayA(ca)
-            Dim strA As String = ""
-            For i As Integer = 0 To arrayA.Length - 1
-                strA = strA & arrayA(i) & " "
+            ReDim Preserve arrayCode(ca)
+            Dim strCode As String = ""
+            For i As Integer = 0 To arrayCode.Length - 1
+                strCode = strCode & arrayCode(i) & " "
             Next
-            frmShiftJISGaiji.tb2.Text = strA
+            frmShiftJISGaiji.tb2.Text = strCode
 
             Dim strC As String = ""
-            For i As Integer = 0 To arrayA.Length - 1
-                strC = strC & arrayC(i)
+            For i As Integer = 0 To arrayCode.Length - 1
+                strC = strC & arrayChar(i)
             Next
 
             Dim strCM As String = ""
-            For i As Integer = 0 To arrayA.Length - 1
-                strCM = strCM & arrayCM(i)
+            For i As Integer = 0 To arrayCode.Length - 1
+                strCM = strCM & arrayMJ(i)
             Next
 
             Dim arrayCombineM(-1) As String
             ReDim arrayCombineM(cCount)
 
             Dim strCombineM As String = ""
-            For i As Integer = 0 To arrayA.Length - 1
-                Dim sjisValu As Integer = Convert.ToInt32(arrayA(i), 16)
-                If sjisValu > &HF03F And sjisValu < &HF9FD Then
-                    arrayCombineM(i) = arrayCM(i)
+            For i As Integer = 0 To arrayCode.Length - 1
+                Dim sjisValue As Integer = Convert.ToInt32(arrayCode(i), 16)
+                If sjisValue > &HF03F And sjisValue < &HF9FD Then
+                    arrayCombineM(i) = arrayMJ(i)
                 Else
-                    arrayCombineM(i) = arrayC(i)
+                    arrayCombineM(i) = arrayChar(i)
                 End If
                 strCombineM = strCombineM & arrayCombineM(i)
             Next

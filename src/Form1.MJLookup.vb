@@ -16,9 +16,9 @@ Partial Public Class Form1
 
             ' ReDim sets the upper bound, so each array gets intCount + 1 slots. The ReDim to 0
             ' just before it is replaced at once.
-            Dim strUniceWork() As String
-            ReDim strUniceWork(0)
-            ReDim strUniceWork(intCount)
+            Dim strUnicodeWork() As String
+            ReDim strUnicodeWork(0)
+            ReDim strUnicodeWork(intCount)
             Dim strUCSWork() As String
             ReDim strUCSWork(0)
             ReDim strUCSWork(intCount)
@@ -57,18 +57,18 @@ Partial Public Class Form1
                         ' The arrays have one slot more than there are elements. After the last
                         ' real code the next slot is Nothing, and this check stops the read there.
                         If strUCSWork(i + 1) IsNot Nothing AndAlso (strUCSWork(i + 1).Substring(0, 3) = "E01" And strUCSWork(i + 1).Length = 5) Then
-                            strUniceWork(j) = strUCSWork(i) & "_" & strUCSWork(i + 1)
+                            strUnicodeWork(j) = strUCSWork(i) & "_" & strUCSWork(i + 1)
                             ' Raising the loop variable skips the selector just merged. From here
-                            ' j trails i, so only the first j entries of strUniceWork are filled.
+                            ' j trails i, so only the first j entries of strUnicodeWork are filled.
                             i += 1
                         Else
-                            strUniceWork(j) = strUCSWork(i)
+                            strUnicodeWork(j) = strUCSWork(i)
                         End If
                     Else
-                        strUniceWork(j) = strUCSWork(i)
+                        strUnicodeWork(j) = strUCSWork(i)
                     End If
                 Else
-                    strUniceWork(j) = strUCSWork(i)
+                    strUnicodeWork(j) = strUCSWork(i)
                 End If
 
                 j += 1
@@ -78,12 +78,12 @@ Partial Public Class Form1
 
             For i = 0 To j - 1
 
-                strAllUnicode = strAllUnicode & strUniceWork(i) & " "
+                strAllUnicode = strAllUnicode & strUnicodeWork(i) & " "
 
-                strMJWork(i) = MJNumberCheck(strUniceWork(i))
+                strMJWork(i) = MJNumberCheck(strUnicodeWork(i))
                 strAllMJ = strAllMJ & strMJWork(i) & " "
 
-                strUCS6Work(i) = UCSToString6(strUniceWork(i))
+                strUCS6Work(i) = UCSToString6(strUnicodeWork(i))
 
                 strMojiWork2 = strMojiWork2 & strUCS6Work(i)
 
@@ -101,21 +101,21 @@ Partial Public Class Form1
                 ' Codes longer than four characters are five-digit codes or merged IVS keys. The
                 ' hex parse below would throw on their underscore. An unmatched one shows as ❌ and
                 ' a matched one as the character rebuilt from its code.
-                If strUniceWork(i).Length > 4 Then
+                If strUnicodeWork(i).Length > 4 Then
                     If strMJWork(i) = "MJ999999" Then
                         strMojiWork(i) = "❌"
                     Else
                         strMojiWork(i) = strUCS6Work(i)
                     End If
                 Else
-                    Dim ch As Integer = Convert.ToInt32(strUniceWork(i), 16)
+                    Dim ch As Integer = Convert.ToInt32(strUnicodeWork(i), 16)
                     ' Private-use codes E000–F8FF are kept as typed when unmatched, and otherwise
                     ' replaced by the UCS2MJNumber result. Any other unmatched code shows as ❌.
                     If ch >= chStart And ch <= chEnd Then
                         If strMJWork(i) = "MJ999999" Then
-                            strMojiWork(i) = UCSToString6(strUniceWork(i))
+                            strMojiWork(i) = UCSToString6(strUnicodeWork(i))
                         Else
-                            strMojiWork(i) = UCS2MJNumber(strUniceWork(i))
+                            strMojiWork(i) = UCS2MJNumber(strUnicodeWork(i))
                         End If
                     Else
                         If strMJWork(i) = "MJ999999" Then
@@ -168,7 +168,7 @@ Partial Public Class Form1
             ReDim strMoji(0)
             ReDim strMoji(cnt)
 
-            Dim stUnicordeAll As String = ""
+            Dim stUnicodeAll As String = ""
             Dim stMJAll As String = ""
 
             ee.Reset()
@@ -179,7 +179,7 @@ Partial Public Class Form1
 
                 Dim strUCS6 As String = TextElementToUCS(strTextElement)
                 strUCS(i) = strUCS6
-                stUnicordeAll = stUnicordeAll & strUCS(i) & " "
+                stUnicodeAll = stUnicodeAll & strUCS(i) & " "
 
                 strMJ(i) = MJNumberCheck(strUCS(i))
                 stMJAll = stMJAll & strMJ(i) & " "
@@ -187,7 +187,7 @@ Partial Public Class Form1
                 i += 1
             End While
 
-            My.Forms.frmUnicodeGaiji.tb2.Text = stUnicordeAll
+            My.Forms.frmUnicodeGaiji.tb2.Text = stUnicodeAll
             My.Forms.frmUnicodeGaiji.tbMJ.Text = stMJAll
 
             Dim chStart As Integer = Convert.ToInt32("E000", 16)
@@ -433,7 +433,7 @@ Partial Public Class Form1
             ' A star on each side makes Like a contains test, so a row whose dicUnicode lists
             ' several codes still matches. Hex digits and "U+" contain no Like wildcard
             ' characters.
-            Dim tmp = From n In arrayHentagana Where n.dicUnicode Like "*" & "U+" & strUnicode & "*" Select n
+            Dim tmp = From n In arrayHentaigana Where n.dicUnicode Like "*" & "U+" & strUnicode & "*" Select n
             Dim rtn As String = ""
             For Each n In tmp
                 rtn = n.dicMJ
@@ -447,7 +447,7 @@ Partial Public Class Form1
         Try
             ' The reading comes from the user, so a ?, *, # or [ in it acts as a Like wildcard
             ' rather than a literal.
-            Dim tmp = From n In arrayHentagana Where n.dicOnka Like "*" & strOnka & "*" Select n
+            Dim tmp = From n In arrayHentaigana Where n.dicOnka Like "*" & strOnka & "*" Select n
             Dim rtn As String = ""
 
             For Each n In tmp
@@ -540,13 +540,13 @@ Partial Public Class Form1
         Public dicKoseki As String
         Public dicGaku As String
 
-        Public Sub New(ByVal id As String, ByVal mj As String, ByVal charname As String, ByVal unicode As String, ByVal moji As String, ByVal mojiunicoce As String, ByVal onka As String, ByVal koseki As String, ByVal gaku As String)
+        Public Sub New(ByVal id As String, ByVal mj As String, ByVal charname As String, ByVal unicode As String, ByVal moji As String, ByVal mojiunicode As String, ByVal onka As String, ByVal koseki As String, ByVal gaku As String)
             dicID = id
             dicMJ = mj
             dicCharName = charname
             dicUnicode = unicode
             dicMoji = moji
-            dicMojiUnicode = mojiunicoce
+            dicMojiUnicode = mojiunicode
             dicOnka = onka
             dicKoseki = koseki
             dicGaku = gaku

@@ -22,7 +22,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Also Nothing until its data is loaded.
     ''' </summary>
-    Private arrayHentagana() As Hentaigana ' Unicode仮名データを含む配列
+    Private arrayHentaigana() As Hentaigana ' Unicode仮名データを含む配列
     ''' <summary>
     ''' Also Nothing until its data is loaded.
     ''' </summary>
