@@ -14,9 +14,8 @@ Partial Public Class Form1
             Dim m As MatchCollection = r.Matches(strCharacterMJNumber)
             Dim mHit As Match = r.Match(strCharacterMJNumber)
 
-            Dim strGetMJNumber(-1) As String
             ' Sized from the match count, and the loop below fills exactly that many slots.
-            ReDim strGetMJNumber(m.Count - 1)
+            Dim strGetMJNumber(m.Count - 1) As String
             Dim i As Integer = 0
 
             Do While mHit.Success 'マッチごとの処理
@@ -78,8 +77,7 @@ Partial Public Class Form1
             End Select
             Return strReturnText
         Catch ex As Exception
-            Dim str As String = ""
-            Return str
+            Return ""
         End Try
     End Function
 
@@ -136,7 +134,7 @@ Partial Public Class Form1
             Dim setE As System.Text.Encoding = System.Text.Encoding.Unicode
             Dim strBuf As String = ""
             '　IVS対応
-            Dim strList() As String = teUCS.Split(Convert.ToChar("_"))
+            Dim strList() As String = teUCS.Split("_"c)
             For i = 0 To strList.Length - 1
                 Dim byu() As Byte = UnicodeByteData(strList(i))
                 strBuf &= setE.GetString(byu)
@@ -150,8 +148,7 @@ Partial Public Class Form1
 
             Return strBuf
         Catch ex As Exception
-            Dim strEr As String = ""
-            Return strEr
+            Return ""
         End Try
     End Function
 
@@ -171,15 +168,12 @@ Partial Public Class Form1
                     byteUnicodeData = New Byte() {Convert.ToByte(u2), Convert.ToByte(u1)}
                 Case 5
                     '上位・下位サロゲート算出
-                    Dim c1 As Integer = Convert.ToInt32(&H10000)
-                    Dim c2 As Integer = Convert.ToInt32(&H400)
+                    Dim c1 As Integer = &H10000
+                    Dim c2 As Integer = &H400
                     ' Split the offset above U+10000 into two 10-bit halves. For U+20B9F the
                     ' offset 0x10B9F gives 0x42 and 0x39F, so the surrogate pair is D842 DF9F.
                     Dim c3 As Integer = Convert.ToInt32((Math.Floor(((i - c1) / c2))))
-                    Dim c4 As Integer = Convert.ToInt32(((i - c1) Mod c2))
-
-                    Dim us1 As String = Convert.ToString((c3 + &HD800), 16).ToUpper()
-                    Dim us2 As String = Convert.ToString((c4 + &HDC00), 16).ToUpper()
+                    Dim c4 As Integer = (i - c1) Mod c2
 
                     Dim us3 As Integer = (c3 + &HD800) \ 256
                     Dim us4 As Integer = (c3 + &HD800) Mod 256
@@ -192,15 +186,12 @@ Partial Public Class Form1
 
                 Case 6
                     '上位・下位サロゲート算出
-                    Dim c1 As Integer = Convert.ToInt32(&H10000)
-                    Dim c2 As Integer = Convert.ToInt32(&H400)
+                    Dim c1 As Integer = &H10000
+                    Dim c2 As Integer = &H400
                     ' Same surrogate split as the five-digit case. Six digits cover U+100000 and
                     ' above.
                     Dim c3 As Integer = Convert.ToInt32((Math.Floor(((i - c1) / c2))))
-                    Dim c4 As Integer = Convert.ToInt32(((i - c1) Mod c2))
-
-                    Dim us1 As String = Convert.ToString((c3 + &HD800), 16).ToUpper()
-                    Dim us2 As String = Convert.ToString((c4 + &HDC00), 16).ToUpper()
+                    Dim c4 As Integer = (i - c1) Mod c2
 
                     Dim us3 As Integer = (c3 + &HD800) \ 256
                     Dim us4 As Integer = (c3 + &HD800) Mod 256
@@ -211,7 +202,6 @@ Partial Public Class Form1
             End Select
             Return byteUnicodeData
         Catch ex As Exception
-            Dim str As String = ""
             Return New Byte() {}
         End Try
     End Function
@@ -219,7 +209,6 @@ Partial Public Class Form1
     Private Sub btCharacter2Unicode_Click(sender As Object, e As EventArgs) Handles btCharacter2Unicode.Click
         Try
             Dim strCharacter As String = tb5.Text
-            Dim u16 As System.Text.Encoding = System.Text.Encoding.Unicode
             Dim teEnumerator As System.Globalization.TextElementEnumerator =
                 Globalization.StringInfo.GetTextElementEnumerator(strCharacter)
             teEnumerator.Reset()
@@ -241,27 +230,17 @@ Partial Public Class Form1
 
     Private Function Character2UCS(ByVal strS As String) As String
         Try
-            Dim u16 As System.Text.Encoding = System.Text.Encoding.Unicode
             Dim teEnumerator As System.Globalization.TextElementEnumerator =
                 Globalization.StringInfo.GetTextElementEnumerator(strS)
             teEnumerator.Reset()
-            Dim strUcs As String
             Dim countUcs As Integer = 0
             While teEnumerator.MoveNext()
                 countUcs += 1
             End While
 
-            Dim arrayUcs(-1) As String
             ' Sized countUcs + 1, one past the element count.
-            ReDim arrayUcs(countUcs)
-            Dim k As Integer = 0
-
-
-            Dim arrayUcs0(-1) As String
-            ReDim arrayUcs0(countUcs)
-
-            Dim arrayUcs1(-1) As String
-            ReDim arrayUcs1(countUcs)
+            Dim arrayUcs0(countUcs) As String
+            Dim arrayUcs1(countUcs) As String
             Dim strUnicodeText As String = ""
             Dim i As Integer = 0
 
@@ -308,7 +287,6 @@ Partial Public Class Form1
     Private Sub Character2Unicode()
         Try
             Dim strCharacter As String = tb5.Text
-            Dim u16 As System.Text.Encoding = System.Text.Encoding.Unicode
             Dim teEnumerator As System.Globalization.TextElementEnumerator = Globalization.StringInfo.GetTextElementEnumerator(strCharacter)
             teEnumerator.Reset()
             Dim strUcs As String = ""
@@ -333,10 +311,9 @@ Partial Public Class Form1
             Dim byteArray() As Byte = System.Text.Encoding.Unicode.GetBytes(te)
             Dim teUCS1 As String = ""
             Dim teUCS2 As String = ""
-            Dim arrUCS0(-1) As String
             ' Sized one past the code-unit count, so at least one slot stays Nothing and ends the
             ' loop below. VB compares Nothing as equal to "".
-            ReDim arrUCS0(byteArray.Length)
+            Dim arrUCS0(byteArray.Length) As String
             Dim a0 As Integer = 0
 
             ' Each pair of UTF-16 LE bytes is swapped into a four-digit big-endian hex unit, so
@@ -371,25 +348,23 @@ Partial Public Class Form1
             End While
             ' Code points are joined with "_". A base character plus a variation selector gives,
             ' for example, "845B_E0100".
-            Return returnUCS.Trim.Replace(" ", "_").ToString
+            Return returnUCS.Trim.Replace(" ", "_")
         Catch ex As Exception
             MessageBox.Show(ex.Message)
-            Dim str As String = ""
-            Return str
+            Return ""
         End Try
     End Function
     Private Function SPToUnicode(ByVal HS As String, ByVal LS As String) As String
         Try
             Dim hs0 As Integer = Convert.ToInt32(HS, 16)
             Dim ls0 As Integer = Convert.ToInt32(LS, 16)
-            Dim c1 As Integer = Convert.ToInt32(&H10000)
-            Dim c2 As Integer = Convert.ToInt32(&H400)
+            Dim c1 As Integer = &H10000
+            Dim c2 As Integer = &H400
             ' Example: D842 and DF9F give 0x10000 + 0x42 * 1024 + 0x39F = 0x20B9F.
-            Dim ucs As Integer = &H10000 + (hs0 - &HD800) * 1024 + (ls0 - &HDC00)
+            Dim ucs As Integer = c1 + (hs0 - &HD800) * c2 + (ls0 - &HDC00)
             Return Convert.ToString(ucs, 16).ToUpper
         Catch ex As Exception
-            Dim str As String = ""
-            Return str
+            Return ""
         End Try
     End Function
 
@@ -415,8 +390,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btFileOpenDialog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btFileOpenDialog.Click
-        Dim fileContents As String = String.Empty
-        Dim filePath As String = String.Empty
 
         Try
             Me.lbFullPath.Text = String.Empty
@@ -439,8 +412,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btShiftJIS_Open_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btShiftJIS_Open.Click
-        Dim fileContents As String = String.Empty
-        Dim filePath As String = String.Empty
         Try
             Me.lbFullPath.Text = String.Empty
             Me.lbFileName.Text = String.Empty
@@ -697,8 +668,7 @@ Partial Public Class Form1
 
             Return strUCS
         Catch ex As Exception
-            Dim str As String = Nothing
-            Return str
+            Return Nothing
         End Try
     End Function
 
@@ -710,8 +680,7 @@ Partial Public Class Form1
             Dim m As MatchCollection = r.Matches(str16)
             Dim mHit As Match = r.Match(str16)
 
-            Dim strGetMJNumber(-1) As String
-            ReDim strGetMJNumber(m.Count - 1)
+            Dim strGetMJNumber(m.Count - 1) As String
             Dim i As Integer = 0
 
 
@@ -724,8 +693,7 @@ Partial Public Class Form1
 
             Return i
         Catch ex As Exception
-            Dim strReturn As Integer = 0
-            Return strReturn
+            Return 0
         End Try
     End Function
 
@@ -753,8 +721,7 @@ Partial Public Class Form1
             Return strUnicodeChar
 
         Catch ex As Exception
-            Dim str As String = Nothing
-            Return str
+            Return Nothing
         End Try
     End Function
 

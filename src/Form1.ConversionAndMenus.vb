@@ -71,14 +71,11 @@ Partial Public Class Form1
       Dim Shift932 As Encoding = Encoding.GetEncoding(932)
       Dim onestr As String = ""
       Dim Bytetype() As Byte = {}
-      Dim sjisHEXs() As String = {}                 'Shift_JIS->16進数
-      ' ReDim takes an upper bound, so each array has maxLen + 1 slots and the last one stays
+      ' The bound is an upper bound, so each array has maxLen + 1 slots and the last one stays
       ' unused.
-      ReDim sjisHEXs(maxLen)
-      Dim onestrs() As String = {}
-      ReDim onestrs(maxLen)
-      Dim sjisRenewMJHEX() As String = {}           'MJ文字図形名、変換MJコード入り16進数（変換できなかったものは、Shift_JISのまま = .Renewed対応）
-      ReDim sjisRenewMJHEX(maxLen)
+      Dim sjisHEXs(maxLen) As String                'Shift_JIS->16進数
+      Dim onestrs(maxLen) As String
+      Dim sjisRenewMJHEX(maxLen) As String          'MJ文字図形名、変換MJコード入り16進数（変換できなかったものは、Shift_JISのまま = .Renewed対応）
       Dim sjisHEXStr As String = ""                 'sjisHEXに使う16進数の文字列
       For i As Integer = 0 To maxLen - 1
         '
@@ -174,12 +171,9 @@ Partial Public Class Form1
       Dim Shift932 As Encoding = Encoding.GetEncoding(932)
       Dim onestr As String = ""
       Dim Bytetype() As Byte = {}
-      Dim sjisHEXs() As String = {}                 'Shift_JIS->16進数
-      ReDim sjisHEXs(maxLen)
-      Dim onestrs() As String = {}
-      ReDim onestrs(maxLen)
-      Dim sjisRenewMJHEX() As String = {}           'MJ文字図形名、変換MJコード入り16進数（変換できなかったものは、Shift_JISのまま = .Renewed対応）
-      ReDim sjisRenewMJHEX(maxLen)
+      Dim sjisHEXs(maxLen) As String                'Shift_JIS->16進数
+      Dim onestrs(maxLen) As String
+      Dim sjisRenewMJHEX(maxLen) As String          'MJ文字図形名、変換MJコード入り16進数（変換できなかったものは、Shift_JISのまま = .Renewed対応）
       Dim sjisHEXStr As String = ""                 'sjisHEXに使う16進数の文字列
       '
       ' Shift_JISの1文字を取得して、16進数（文字列）にする。
@@ -691,17 +685,12 @@ Partial Public Class Form1
       '
       ' 一文字ずつのUnicodeを配列に入れる。
       '
-      Dim arrayUCS() As String = {}                                     'Unicode (TextElementToUCS)
       ' The upper bound arrayLen leaves one spare slot beyond the counted elements.
-      ReDim arrayUCS(arrayLen)
-      Dim arrayUnicode() As String = {}                                 '組み合わせ文字をまとめたUnicode
-      ReDim arrayUnicode(arrayLen)
-      Dim arrayMJ() As String = {}                                      'MJNumber           (MJNumberCheck)
-      ReDim arrayMJ(arrayLen)
-      Dim arrayUCS6() As String = {}                                    'MJ文字図形名       (UCSToString6)
-      ReDim arrayUCS6(arrayLen)
-      Dim arrayMoji() As String = {}                                    'Unicode -> MJ文字図形名（ UnicodeGaiji -> MJnumber）
-      ReDim arrayMoji(arrayLen)
+      Dim arrayUCS(arrayLen) As String                                     'Unicode (TextElementToUCS)
+      Dim arrayUnicode(arrayLen) As String                                 '組み合わせ文字をまとめたUnicode
+      Dim arrayMJ(arrayLen) As String                                      'MJNumber           (MJNumberCheck)
+      Dim arrayUCS6(arrayLen) As String                                    'MJ文字図形名       (UCSToString6)
+      Dim arrayMoji(arrayLen) As String                                    'Unicode -> MJ文字図形名（ UnicodeGaiji -> MJnumber）
 
       Dim UnicodeAndMJ As String = ""                                    'Unicode文字列　（確認用）
       Dim UnicodeAndMJFonts As String = ""                               'Fontに表示のためのフォント名　(確認用)

@@ -195,14 +195,11 @@ Partial Public Class Form1
             ' Each character takes one or two bytes, so bs.Length + 1 slots always hold every code;
             ' arrayCode is cut to the codes read, plus one slot that stays Nothing.
             Dim cCount As Integer = bs.Length
-            Dim arrayCode(-1) As String
-            ReDim arrayCode(cCount)
+            Dim arrayCode(cCount) As String
 
-            Dim arrayChar(-1) As String
-            ReDim arrayChar(cCount)
+            Dim arrayChar(cCount) As String
 
-            Dim arrayMJ(-1) As String
-            ReDim arrayMJ(cCount)
+            Dim arrayMJ(cCount) As String
 
             Dim ca As Integer = 0
             ' A lead byte (81-9F, E0-FC) and the byte after it make one code; any other byte, such
@@ -238,8 +235,7 @@ Partial Public Class Form1
                 strCM = strCM & arrayMJ(i)
             Next
 
-            Dim arrayCombineM(-1) As String
-            ReDim arrayCombineM(cCount)
+            Dim arrayCombineM(cCount) As String
 
             Dim strCombineM As String = ""
             ' A Nothing slot converts to 0 and takes the else branch, adding nothing to the text.
@@ -275,14 +271,11 @@ Partial Public Class Form1
             Dim c1 As String = ""
             Dim c2 As String = ""
             Dim cCount As Integer = bs.Length
-            Dim arrayCode(-1) As String
-            ReDim arrayCode(cCount)
+            Dim arrayCode(cCount) As String
 
-            Dim arrayChar(-1) As String
-            ReDim arrayChar(cCount)
+            Dim arrayChar(cCount) As String
 
-            Dim arrayMJ(-1) As String
-            ReDim arrayMJ(cCount)
+            Dim arrayMJ(cCount) As String
 
             Dim ca As Integer = 0
             For i As Integer = 0 To bs.Length - 1
@@ -316,8 +309,7 @@ Partial Public Class Form1
                 strCM = strCM & arrayMJ(i)
             Next
 
-            Dim arrayCombineM(-1) As String
-            ReDim arrayCombineM(cCount)
+            Dim arrayCombineM(cCount) As String
 
             Dim strCombineM As String = ""
             For i As Integer = 0 To arrayCode.Length - 1
@@ -340,15 +332,13 @@ Partial Public Class Form1
         Try
             Dim strCode As String = str932
             Dim SJIS As Encoding = Encoding.GetEncoding(932)
-            Dim bytes() As Byte
-            ReDim bytes(-1)
             Dim i As Integer = Convert.ToInt32(strCode, 16)
             ' Two hex digits are a one-byte character; otherwise the first four hex digits are
             ' used. Any other short or non-hex string returns "".
             If strCode.Length = 2 Then Return SJIS.GetString({Convert.ToByte(i)})
             Dim cAb1 As Integer = Convert.ToInt32(strCode.Substring(0, 2), 16)
             Dim cAb2 As Integer = Convert.ToInt32(strCode.Substring(2, 2), 16)
-            bytes = {Convert.ToByte(cAb1), Convert.ToByte(cAb2)}
+            Dim bytes() As Byte = {Convert.ToByte(cAb1), Convert.ToByte(cAb2)}
             Return SJIS.GetString(bytes)
         Catch ex As Exception
             Return ""
@@ -414,8 +404,7 @@ Partial Public Class Form1
             Dim reg As Regex = New Regex("MJ[0-9]{6}", RegexOptions.IgnoreCase)
             Dim mc As MatchCollection = reg.Matches(frmShiftJISGaiji.tb3.Text)
             Dim mt As Match = reg.Match(frmShiftJISGaiji.tb3.Text)
-            Dim strMJArray(-1) As String
-            ReDim strMJArray(mc.Count - 1)
+            Dim strMJArray(mc.Count - 1) As String
             Dim i As Integer = 0
             While mt.Success
                 strMJArray(i) = mt.Value
@@ -506,8 +495,7 @@ Partial Public Class Form1
                                          & "|Ux[0-9A-F]{4,5}|[0-9A-F]{4,5}|[あ-ん]", RegexOptions.IgnoreCase)
             Dim mc As MatchCollection = reg.Matches(str16)
             Dim mt As Match = reg.Match(str16)
-            Dim strMJArray(-1) As String
-            ReDim strMJArray(mc.Count - 1)
+            Dim strMJArray(mc.Count - 1) As String
             Dim i As Integer = 0
             While mt.Success
                 strMJArray(i) = mt.Value
@@ -532,8 +520,7 @@ Partial Public Class Form1
             Dim reg As Regex = New Regex("MJ[0-9]{6}", RegexOptions.IgnoreCase)
             Dim mc As MatchCollection = reg.Matches(strCharacterMJNumber)
             Dim mt As Match = reg.Match(strCharacterMJNumber)
-            Dim strMJArray(-1) As String
-            ReDim strMJArray(mc.Count - 1)
+            Dim strMJArray(mc.Count - 1) As String
             Dim i As Integer = 0
             While mt.Success
                 strMJArray(i) = mt.Value

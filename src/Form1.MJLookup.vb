@@ -14,23 +14,12 @@ Partial Public Class Form1
                 intCount += 1
             End While
 
-            ' ReDim sets the upper bound, so each array gets intCount + 1 slots. The ReDim to 0
-            ' just before it is replaced at once.
-            Dim strUnicodeWork() As String
-            ReDim strUnicodeWork(0)
-            ReDim strUnicodeWork(intCount)
-            Dim strUCSWork() As String
-            ReDim strUCSWork(0)
-            ReDim strUCSWork(intCount)
-            Dim strMJWork() As String
-            ReDim strMJWork(0)
-            ReDim strMJWork(intCount)
-            Dim strUCS6Work() As String
-            ReDim strUCS6Work(0)
-            ReDim strUCS6Work(intCount)
-            Dim strMojiWork() As String
-            ReDim strMojiWork(0)
-            ReDim strMojiWork(intCount)
+            ' Each array gets intCount + 1 slots, one more than there are elements.
+            Dim strUnicodeWork(intCount) As String
+            Dim strUCSWork(intCount) As String
+            Dim strMJWork(intCount) As String
+            Dim strUCS6Work(intCount) As String
+            Dim strMojiWork(intCount) As String
 
             Dim strAllUnicode As String = ""
             Dim strAllMJ As String = ""
@@ -155,18 +144,10 @@ Partial Public Class Form1
                 cnt += 1
             End While
 
-            Dim strUCS() As String
-            ReDim strUCS(0)
-            ReDim strUCS(cnt)
-            Dim strMJ() As String
-            ReDim strMJ(0)
-            ReDim strMJ(cnt)
-            Dim strUTN6() As String
-            ReDim strUTN6(0)
-            ReDim strUTN6(cnt)
-            Dim strMoji() As String
-            ReDim strMoji(0)
-            ReDim strMoji(cnt)
+            Dim strUCS(cnt) As String
+            Dim strMJ(cnt) As String
+            Dim strUTN6(cnt) As String
+            Dim strMoji(cnt) As String
 
             Dim stUnicodeAll As String = ""
             Dim stMJAll As String = ""
