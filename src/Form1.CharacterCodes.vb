@@ -1,11 +1,8 @@
-Imports System.Runtime.InteropServices.Marshal
 Imports System.Text.RegularExpressions
 Imports System.IO
-Imports System.Drawing
 
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Private Sub MJMatchToUCSMJCharacter(ByVal strCharacterMJNumber As String)
         Try
@@ -560,7 +557,7 @@ Partial Public Class Form1
             Dim i1 As Integer = Convert.ToInt32(TextElementToUCS(str1), 16)
             ' U+3042–U+3093 is あ to ん. The kana actually looked up is the first character of
             ' tbOnka, not of str16.
-            If i1 >= Convert.ToInt32("3042", 16) And i1 <= Convert.ToInt32("3093", 16) Then
+            If i1 >= &H3042 And i1 <= &H3093 Then
                 Dim onkana As String = tbOnka.Text.Substring(0, 1)
                 Dim strArray() As String = HentaiganaOnkaToUCS(onkana).Split("/")
                 For k = 0 To strArray.Length - 2
@@ -620,7 +617,7 @@ Partial Public Class Form1
             Dim i1 As Integer = Convert.ToInt32(TextElementToUCS(str1), 16)
 
             '仮名入力
-            If i1 >= Convert.ToInt32("3042", 16) And i1 <= Convert.ToInt32("3093", 16) Then
+            If i1 >= &H3042 And i1 <= &H3093 Then
                 Dim onkana As String = tbOnka.Text.Substring(0, 1)
                 Dim strArray() As String = HentaiganaOnkaToUCS(onkana).Split("/")
 

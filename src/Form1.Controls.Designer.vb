@@ -1,5 +1,4 @@
 Partial Class Form1
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents tb1 As System.Windows.Forms.TextBox
     Friend WithEvents tb6 As System.Windows.Forms.TextBox

@@ -1,9 +1,7 @@
-Imports UnicodeGaiji2MJCharacter_100.frmVersion
 Imports System.Globalization
 Imports System.Text
 
 Partial Public Class Form1
-  Inherits System.Windows.Forms.Form
 
   '----------------------------------------------------------------------------------------------------
   Private Sub btShiftJISGaijiDictionalyOpen_Click(sender As System.Object, e As System.EventArgs) Handles btShiftJISGaijiDictionalyOpen.Click
@@ -103,8 +101,8 @@ Partial Public Class Form1
       '
       ' Unicode文字図形用領域外の文字は、Unicode外字に変換する。
       '
-      Dim sjisGaijiStart As Integer = Convert.ToInt32("F040", 16)
-      Dim sjisGaijiEnd As Integer = Convert.ToInt32("F9FC", 16)
+      Dim sjisGaijiStart As Integer = &HF040
+      Dim sjisGaijiEnd As Integer = &HF9FC
       Dim sjisMJHEXStr As String = ""                 'sjisRenewMJHEXに使う16進数の文字列
       For i As Integer = 0 To maxLen - 1
         Dim tgt As Integer = Convert.ToInt32(sjisHEXs(i), 16)
@@ -198,8 +196,8 @@ Partial Public Class Form1
       '
       ' Unicode外字領域外の文字は、Unicode外字に変換する。
       '
-      Dim sjisGaijiStart As Integer = Convert.ToInt32("F040", 16)
-      Dim sjisGaijiEnd As Integer = Convert.ToInt32("F9FC", 16)
+      Dim sjisGaijiStart As Integer = &HF040
+      Dim sjisGaijiEnd As Integer = &HF9FC
       Dim sjisMJHEXStr As String = ""                 'sjisRenewMJHEXに使う16進数の文字列
       For i As Integer = 0 To maxLen - 1
         Dim tgt As Integer = Convert.ToInt32(sjisHEXs(i), 16)
@@ -501,10 +499,9 @@ Partial Public Class Form1
         If (fd.ShowDialog() = DialogResult.OK) Then
           'ダイアログでOKボタンで閉じた場合は、フォントを変更する
           tb1.Font = fd.Font
-          Dim saiz1 As Single = Convert.ToSingle(fd.Font.Size)
           ' The result box always keeps IPAmj明朝 and only follows the chosen size, so the converted
           ' glyphs stay in that font.
-          tb5.Font = New Font("IPAmj明朝", saiz1, FontStyle.Regular)
+          tb5.Font = New Font("IPAmj明朝", fd.Font.Size, FontStyle.Regular)
           tb1.ForeColor = fd.Color
           ' Convert.ToUInt32 rounds to the nearest even integer, so a 10.5 point size shows as 10
           ' and 11.5 as 12.
@@ -744,8 +741,8 @@ Partial Public Class Form1
       frmUnicodeGaiji.tb2.Text = UnicodeAndMJ                           'Unicode文字列　（確認用）
       ' E000..F8FF is the BMP Private Use Area; only single four-digit entries inside it are
       ' looked up through UCS2MJNumber.
-      Dim unicodeStart As Integer = Convert.ToInt32("E000", 16)
-      Dim unicodeEND As Integer = Convert.ToInt32("F8FF", 16)
+      Dim unicodeStart As Integer = &HE000
+      Dim unicodeEND As Integer = &HF8FF
       Dim strMoji As String = ""                                        'frmUnicodeGaijiのtb3を指す
       '
       ' もし、Unicode外字ならば、MJ番号に変更する。

@@ -3,7 +3,6 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
@@ -18,12 +17,11 @@ Partial Public Class Form1
             tb1.Select()
             tbShiftJISCode.Select()
 
-            ' False is taken as a length of 0, which puts the caret at the end without selecting
-            ' text.
-            tb1.Select(tb1.Text.Length, False)
-            tbShiftJISCode.Select(tbShiftJISCode.Text.Length, False)
+            ' A length of 0 puts the caret at the end without selecting text.
+            tb1.Select(tb1.Text.Length, 0)
+            tbShiftJISCode.Select(tbShiftJISCode.Text.Length, 0)
 
-            lbFont.Text = "[フォント名] " & "IPAmj明朝 " & Convert.ToString(24)
+            lbFont.Text = "[フォント名] IPAmj明朝 24"
 
             btShiftJISCharacter.Select()
             tbShiftJISCode.Select()
@@ -55,14 +53,7 @@ Partial Public Class Form1
                 strData = strData.Replace(vbCr, "")
                 Dim arrayData() As String = strData.Split("/"c)
 
-                Select Case no
-                    Case 0
-                        arrayRowCount = arrayData.Length '行数
-                    Case 1
-                        arrayRowCount = arrayData.Length '行数
-                    Case 2
-                        arrayRowCount = arrayData.Length '行数
-                End Select
+                arrayRowCount = arrayData.Length '行数
 
                 arrayRowCountSum = arrayRowCountSum + arrayRowCount
                 ' Grows the table to the running total of rows in all chunks so far. arrayIndex
@@ -156,8 +147,6 @@ Partial Public Class Form1
             Dim bs As Byte() = Encoding.GetEncoding(932).GetBytes(strS)
             Dim c1 As String = ""
             Dim c2 As String = ""
-            Dim cCount As Integer = bs.Length / 2
-            Dim g As Integer = 0
             Dim bln As Boolean = False
 
             ' An odd last byte is read as both c1 and c2 of its pass, so it is checked too.
@@ -172,7 +161,6 @@ Partial Public Class Form1
                     bln = True
                     Exit For
                 End If
-                g = g + 1
             Next i
             Return bln
         Catch ex As Exception
@@ -224,16 +212,6 @@ Partial Public Class Form1
                 strCode = strCode & arrayCode(i) & " "
             Next
             frmShiftJISGaiji.tb2.Text = strCode
-
-            Dim strC As String = ""
-            For i As Integer = 0 To arrayCode.Length - 1
-                strC = strC & arrayChar(i)
-            Next
-
-            Dim strCM As String = ""
-            For i As Integer = 0 To arrayCode.Length - 1
-                strCM = strCM & arrayMJ(i)
-            Next
 
             Dim arrayCombineM(cCount) As String
 
@@ -298,16 +276,6 @@ Partial Public Class Form1
                 strCode = strCode & arrayCode(i) & " "
             Next
             frmShiftJISGaiji.tb2.Text = strCode
-
-            Dim strC As String = ""
-            For i As Integer = 0 To arrayCode.Length - 1
-                strC = strC & arrayChar(i)
-            Next
-
-            Dim strCM As String = ""
-            For i As Integer = 0 To arrayCode.Length - 1
-                strCM = strCM & arrayMJ(i)
-            Next
 
             Dim arrayCombineM(cCount) As String
 

@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Converts the text to codes, merges IVS pairs, looks up an MJ number for each code and fills
@@ -80,8 +79,8 @@ Partial Public Class Form1
 
             My.Forms.frmUnicodeGaiji.tb2.Text = strAllUnicode
 
-            Dim chStart As Integer = Convert.ToInt32("E000", 16)
-            Dim chEnd As Integer = Convert.ToInt32("F8FF", 16)
+            Dim chStart As Integer = &HE000
+            Dim chEnd As Integer = &HF8FF
 
             Dim strMojiWork3 As String = ""
 
@@ -171,8 +170,8 @@ Partial Public Class Form1
             My.Forms.frmUnicodeGaiji.tb2.Text = stUnicodeAll
             My.Forms.frmUnicodeGaiji.tbMJ.Text = stMJAll
 
-            Dim chStart As Integer = Convert.ToInt32("E000", 16)
-            Dim chEnd As Integer = Convert.ToInt32("F8FF", 16)
+            Dim chStart As Integer = &HE000
+            Dim chEnd As Integer = &HF8FF
 
             Dim strMojiAll As String = ""
 
@@ -219,11 +218,7 @@ Partial Public Class Form1
 
     Private Sub cbMJGaiji_CheckedChanged(sender As Object, e As System.EventArgs) Handles cbMJGaiji.CheckedChanged
         Try
-            If cbMJGaiji.Checked = True Then
-                blMJGaiji = True
-            Else
-                blMJGaiji = False
-            End If
+            blMJGaiji = cbMJGaiji.Checked
         Catch ex As Exception
             MessageBox.Show(Err.Description)
         End Try
@@ -270,11 +265,7 @@ Partial Public Class Form1
 
     Private Sub cbShiftJISGaiji_CheckedChanged(sender As Object, e As System.EventArgs) Handles cbShiftJISGaiji.CheckedChanged
         Try
-            If cbShiftJISGaiji.Checked = True Then
-                blShiftJISGaiji = True
-            Else
-                blShiftJISGaiji = False
-            End If
+            blShiftJISGaiji = cbShiftJISGaiji.Checked
         Catch ex As Exception
             MessageBox.Show(Err.Description)
         End Try
@@ -331,22 +322,22 @@ Partial Public Class Form1
                     ' The order of these checks matters. Line breaks, then 0020–303F, then kana
                     ' 3040–30FF get the fixed markers MJ000000, MJ111111 and MJ222222 without any
                     ' lookup, so the display step never treats them as unmatched (MJ999999).
-                    If i = Convert.ToInt32("000A", 16) OrElse i = Convert.ToInt32("000D", 16) Then
+                    If i = &HA OrElse i = &HD Then
                         strUnicodeToMJ = "MJ000000"
                     Else
-                        If i >= Convert.ToInt32("0020", 16) AndAlso i <= Convert.ToInt32("303F", 16) Then
+                        If i >= &H20 AndAlso i <= &H303F Then
                             strUnicodeToMJ = "MJ111111"
                         Else
-                            If i >= Convert.ToInt32("3040", 16) AndAlso i <= Convert.ToInt32("30FF", 16) Then
+                            If i >= &H3040 AndAlso i <= &H30FF Then
                                 strUnicodeToMJ = "MJ222222"
                             Else
-                                If i >= Convert.ToInt32("E000", 16) AndAlso i <= Convert.ToInt32("F8FF", 16) Then
+                                If i >= &HE000 AndAlso i <= &HF8FF Then
                                     strUnicodeToMJ = UCS2MJNumber(strUCS)
                                 Else
                                     ' An empty result from the historical kana lookup is not
                                     ' turned into MJ999999, so such a character is displayed
                                     ' rather than marked ❌.
-                                    If i >= Convert.ToInt32("1B001", 16) AndAlso i <= Convert.ToInt32("1B11F", 16) Then
+                                    If i >= &H1B001 AndAlso i <= &H1B11F Then
                                         strUnicodeToMJ = HentaiKanaToMJNumber(strUCS)
                                     Else
                                         strUnicodeToMJ = UCSToMJNumber(strUCS)
