@@ -169,7 +169,7 @@ Partial Public Class Form1
                     Dim c2 As Integer = &H400
                     ' Split the offset above U+10000 into two 10-bit halves. For U+20B9F the
                     ' offset 0x10B9F gives 0x42 and 0x39F, so the surrogate pair is D842 DF9F.
-                    Dim c3 As Integer = Convert.ToInt32((Math.Floor(((i - c1) / c2))))
+                    Dim c3 As Integer = Convert.ToInt32(Math.Floor((i - c1) / c2))
                     Dim c4 As Integer = (i - c1) Mod c2
 
                     Dim us3 As Integer = (c3 + &HD800) \ 256
@@ -187,7 +187,7 @@ Partial Public Class Form1
                     Dim c2 As Integer = &H400
                     ' Same surrogate split as the five-digit case. Six digits cover U+100000 and
                     ' above.
-                    Dim c3 As Integer = Convert.ToInt32((Math.Floor(((i - c1) / c2))))
+                    Dim c3 As Integer = Convert.ToInt32(Math.Floor((i - c1) / c2))
                     Dim c4 As Integer = (i - c1) Mod c2
 
                     Dim us3 As Integer = (c3 + &HD800) \ 256

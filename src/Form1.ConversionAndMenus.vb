@@ -207,8 +207,7 @@ Partial Public Class Form1
           Dim strArray() As String = ShiftJIS2MJNumberUCS(sjisHEXs(i)).Split("$")
           Dim target As String = ""
           If strArray(0) = "MJ999999" Then
-            Dim tmp As String = UCSToString6(strArray(1))
-            target = tmp
+            target = UCSToString6(strArray(1))
           Else
             target = strArray(0)
           End If
