@@ -169,13 +169,17 @@ Partial Public Class Form1
 
     End Function
 
-    ''' <summary>
-    ''' Splits tb1 into one- or two-byte code page 932 codes. tb2 shows them in hex separated by spaces, and
-    ''' tb3 shows the text with user-defined codes replaced by MJ values.
-    ''' </summary>
     Private Sub btShiftJISCode4_Click(sender As Object, e As EventArgs) Handles btShiftJISCode4.Click
+        ShiftJISGaiji2MJUCSCharacter(tb1.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Splits the text into one- or two-byte code page 932 codes. tb2 shows them in hex separated by
+    ''' spaces, and tb3 shows the text with user-defined codes replaced by MJ values.
+    ''' </summary>
+    Private Sub ShiftJISGaiji2MJUCSCharacter(ShiftJISCode As String)
         Try
-            Dim strShiftJIS As String = tb1.Text
+            Dim strShiftJIS As String = ShiftJISCode
 
             Dim bs As Byte() = Encoding.GetEncoding(932).GetBytes(strShiftJIS)
             Dim c1 As String = ""
@@ -223,65 +227,6 @@ Partial Public Class Form1
                 ' Only codes F040 through F9FC, the code page 932 user-defined area, take the MJ
                 ' value from the CSV table. Every other code shows its decoded character. A
                 ' user-defined code with no CSV row adds nothing to the text.
-                If sjisValue > &HF03F And sjisValue < &HF9FD Then
-                    arrayCombineM(i) = arrayMJ(i)
-                Else
-                    arrayCombineM(i) = arrayChar(i)
-                End If
-                strCombineM = strCombineM & arrayCombineM(i)
-            Next
-            frmShiftJISGaiji.tb3.Text = strCombineM
-
-        Catch ex As Exception
-            MessageBox.Show(ex.Message)
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Same steps as btShiftJISCode4_Click, but on the given string instead of tb1.Text. Results go
-    ''' to frmShiftJISGaiji.tb2 and tb3.
-    ''' </summary>
-    Private Sub ShiftJISGaiji2MJUCSCharacter(ShiftJISCode As String)
-        Try
-            Dim strShiftJIS As String = ShiftJISCode
-
-            Dim bs As Byte() = Encoding.GetEncoding(932).GetBytes(strShiftJIS)
-            Dim c1 As String = ""
-            Dim c2 As String = ""
-            Dim cCount As Integer = bs.Length
-            Dim arrayCode(cCount) As String
-
-            Dim arrayChar(cCount) As String
-
-            Dim arrayMJ(cCount) As String
-
-            Dim ca As Integer = 0
-            For i As Integer = 0 To bs.Length - 1
-                c1 = "00" & Convert.ToString(bs(i), 16).ToUpper()
-                c2 = ""
-                If ((bs(i) >= &H81 And bs(i) <= &H9F) Or (bs(i) >= &HE0 And bs(i) <= &HFC)) And i < bs.Length - 1 Then
-                    c2 = "00" & Convert.ToString(bs(i + 1), 16).ToUpper()
-                    c2 = c2.Substring(c2.Length - 2, 2)
-                    i = i + 1
-                End If
-                c1 = c1.Substring(c1.Length - 2, 2)
-                arrayCode(ca) = (c1 & c2)
-                arrayChar(ca) = ShiftJISCode2Char(c1 & c2)
-                arrayMJ(ca) = ShiftJIS2MJNumber(c1 & c2)
-                ca = ca + 1
-            Next
-            ReDim Preserve arrayCode(ca)
-            Dim strCode As String = ""
-            For i As Integer = 0 To arrayCode.Length - 1
-                strCode = strCode & arrayCode(i) & " "
-            Next
-            frmShiftJISGaiji.tb2.Text = strCode
-
-            Dim arrayCombineM(cCount) As String
-
-            Dim strCombineM As String = ""
-            For i As Integer = 0 To arrayCode.Length - 1
-                Dim sjisValue As Integer = Convert.ToInt32(arrayCode(i), 16)
                 If sjisValue > &HF03F And sjisValue < &HF9FD Then
                     arrayCombineM(i) = arrayMJ(i)
                 Else
